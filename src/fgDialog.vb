@@ -1141,7 +1141,7 @@ Partial Public Class fgDialog
                 If Ctr(i).Text.ToLower = ctrName.ToLower Then
                     Ctr(i).Checked = Check
                     ctrText = Ctr(i).Text
-                    ctrName = Ctr(i).Name
+                    Me.ctrName = Ctr(i).Name
                 End If
             Next i
         End Sub
@@ -1617,6 +1617,18 @@ Partial Public Class fgDialog
     End Sub
 
 #Region " Tools 4 Movable Frames "
+    Private Sub plnMain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If e.Button = MouseButtons.Left Then
+            If xMovable = True Then
+
+                ' The grab point, relative to plnMain, that MouseMove measures the drag from.
+                Me.pt = New Point(e.X, e.Y)
+                MousPosX = e.X
+                MousPosY = e.Y
+
+            End If
+        End If
+    End Sub
     Private Sub plnMain_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles plnMain.MouseMove
         ' Dragging only runs while pt holds a grab point. MouseUp resets it to Point.Empty.
         If pt = Point.Empty Then Exit Sub
