@@ -26,32 +26,43 @@ Public Class FieldTests
         Assert.Throws(Of ArgumentOutOfRangeException)(Sub() dlg.dNumUpDownSetValue(0, 11))
     End Sub
 
+    Private Shared Function FloatDialog() As fgDialog.fgDialog
+        Dim dlg As New fgDialog.fgDialog
+        dlg.dFloat(0, "Decimal:", 2)
+        dlg.dText(0, "Text:")
+        Return dlg
+    End Function
+
+    ''' <summary>
+    ''' Types text into the decimal field, then moves the focus on to the text field below it
+    ''' (both text boxes are named txtFloat).
+    ''' </summary>
+    Private Shared Sub EnterAndLeave(ByVal frm As Form, ByVal text As String)
+        Dim boxes = frm.Controls.Find("txtFloat", True)
+        boxes(0).Focus()
+        boxes(0).Text = text
+        boxes(1).Focus()
+    End Sub
+
     <Fact>
     Public Sub DecimalFieldStartsAtZeroAndRoundsOnLeaving()
         Using New Culture("en-US")
-            Dim dlg As New fgDialog.fgDialog
-            dlg.dFloat(0, "Decimal:", 2)
-            dlg.dText(0, "Text:")
+            Dim dlg = FloatDialog()
             Assert.Equal("0.00", dlg.dFloatGetValue(0))
             dlg.dFloatSetValue(0, "1.5")
             Assert.Equal("1.5", dlg.dFloatGetValue(0))
             Run(dlg, _
                 Sub(frm)
-                    Dim txt = Find(frm, "txtFloat")
-                    txt.Focus()
-                    txt.Text = "3.14159"
-                    Find(frm, "plnFloat").Controls(1).Focus()
+                    EnterAndLeave(frm, "3.14159")
+                    Assert.Equal("3.14", dlg.dFloatGetValue(0))
                 End Sub)
-            Assert.Equal("3.14", dlg.dFloatGetValue(0))
         End Using
     End Sub
 
     <Fact>
     Public Sub DecimalFieldFiltersKeysAndKeepsTextThatIsNoNumber()
         Using New Culture("en-US")
-            Dim dlg As New fgDialog.fgDialog
-            dlg.dFloat(0, "Decimal:", 2)
-            dlg.dText(0, "Text:")
+            Dim dlg = FloatDialog()
             Run(dlg, _
                 Sub(frm)
                     Dim txt = CType(Find(frm, "txtFloat"), TextBox)
@@ -66,11 +77,9 @@ Public Class FieldTests
                     txt.Text = "1.5"
                     Assert.False(Typed(txt, "."c))
 
-                    txt.Focus()
-                    txt.Text = "abc"
-                    Find(frm, "plnFloat").Controls(1).Focus()
+                    EnterAndLeave(frm, "abc")
+                    Assert.Equal("abc", dlg.dFloatGetValue(0))
                 End Sub)
-            Assert.Equal("abc", dlg.dFloatGetValue(0))
         End Using
     End Sub
 
