@@ -952,8 +952,8 @@ Partial Public Class fgDialog
         End Property
 
         ''' <summary>
-        ''' ctrText and ctrName are only set by a click or by a Checked call. Both are Nothing
-        ''' before either happens.
+        ''' ctrText and ctrName are only set by a click or by a Checked call that checks. Both are
+        ''' Nothing before either happens, and again after a Checked call unchecks that button.
         ''' </summary>
         Public ReadOnly Property CheckedText As String
             Get
@@ -974,8 +974,13 @@ Partial Public Class fgDialog
             For i = 0 To intAnzahlBtn - 1
                 If Ctr(i).Text.ToLower = ctrName.ToLower Then
                     Ctr(i).Checked = Check
-                    ctrText = Ctr(i).Text
-                    Me.ctrName = Ctr(i).Name
+                    If Check Then
+                        ctrText = Ctr(i).Text
+                        Me.ctrName = Ctr(i).Name
+                    ElseIf Me.ctrName = Ctr(i).Name Then
+                        ctrText = Nothing
+                        Me.ctrName = Nothing
+                    End If
                 End If
             Next i
         End Sub
@@ -1002,6 +1007,7 @@ Partial Public Class fgDialog
             Dim rect As New Rectangle(4 * intw, 0, plnCtr.Width - 9 * intw, plnCtr.Height - 3 * intw)
             Dim pen As New Pen(Color.Black, 1)
             e.Graphics.DrawRectangle(pen, rect)
+            pen.Dispose()
         End Sub
 
         Protected Overloads Sub Dispose _
@@ -1165,6 +1171,7 @@ Partial Public Class fgDialog
             Dim rect As New Rectangle(4 * intw, 0, plnCtr.Width - 9 * intw, plnCtr.Height - 3 * intw)
             Dim pen As New Pen(Color.Black, 1)
             e.Graphics.DrawRectangle(pen, rect)
+            pen.Dispose()
         End Sub
 
         Protected Overloads Sub Dispose _
@@ -1237,7 +1244,8 @@ Partial Public Class fgDialog
             Dim gr As Graphics
 
             ' The resource image only supplies a Graphics to measure with. Nothing is drawn on it.
-            gr = System.Drawing.Graphics.FromImage(My.Resources.x)
+            Dim bmp As Bitmap = My.Resources.x
+            gr = System.Drawing.Graphics.FromImage(bmp)
 
             Dim sizeText As SizeF = gr.MeasureString("Xy9Tq", lblCtr.Font)
             Dim sizeText2 As SizeF = gr.MeasureString(lblCtr.Text, lblCtr.Font)
@@ -1268,6 +1276,7 @@ Partial Public Class fgDialog
 
             plnCtr.Height = lblCtr.Height + 4
             gr.Dispose()
+            bmp.Dispose()
         End Sub
 
         Protected Overloads Sub Dispose _
@@ -1681,6 +1690,7 @@ Partial Public Class fgDialog
             End If
             Dim pen As New Pen(cBorderColor, intBorderthick)
             e.Graphics.DrawRectangle(pen, rect)
+            pen.Dispose()
         End If
 
     End Sub
