@@ -1496,7 +1496,7 @@ Partial Public Class fgDialog
     End Sub
 
     Public Function ShowDialog() As Int32
-        Dim TopM, LeftM As Int32
+        Dim intScreenWidth, intScreenHeight As Int32
 
         Dim dAnzeigeHeight As Integer = intControlsTop
 
@@ -1557,12 +1557,11 @@ Partial Public Class fgDialog
         Me.frmMain.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.frmMain.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
 
-        ' TopM holds the screen width and LeftM the height. The two lines below use them that way
-        ' to centre the form.
-        TopM = Screen.PrimaryScreen.Bounds.Width
-        LeftM = Screen.PrimaryScreen.Bounds.Height
-        frmMain.Top = (LeftM - frmMain.Height) / 2
-        frmMain.Left = (TopM - frmMain.Width) / 2
+        ' Centre the form on the primary screen.
+        intScreenWidth = Screen.PrimaryScreen.Bounds.Width
+        intScreenHeight = Screen.PrimaryScreen.Bounds.Height
+        frmMain.Top = (intScreenHeight - frmMain.Height) / 2
+        frmMain.Left = (intScreenWidth - frmMain.Width) / 2
 
         ' This replaces the vertical centring and puts the form at the title height plus 5 (27
         ' with the 22 pixel label). Left keeps its centred value. MouseUp keeps the form at least
