@@ -668,11 +668,11 @@ Partial Public Class fgDialog
             lblCtr.Text = strPrompt
             Dim item As String
             For Each item In Items
-                txtCtr.Items.Add(item)
+                cboCtr.Items.Add(item)
             Next
             ' Selecting index 0 needs at least one item. An empty Items array makes this throw
             ' ArgumentOutOfRangeException.
-            txtCtr.SelectedIndex = 0
+            cboCtr.SelectedIndex = 0
         End Sub
 
         Public ReadOnly Property ControlRef As Panel
@@ -683,7 +683,7 @@ Partial Public Class fgDialog
 
         Public ReadOnly Property Index As Integer
             Get
-                Return txtCtr.SelectedIndex
+                Return cboCtr.SelectedIndex
             End Get
         End Property
 
@@ -693,7 +693,7 @@ Partial Public Class fgDialog
         ''' </summary>
         Public ReadOnly Property Value As String
             Get
-                Return txtCtr.Text
+                Return cboCtr.Text
             End Get
         End Property
 
@@ -710,14 +710,14 @@ Partial Public Class fgDialog
 
             Me.plnCtr = New System.Windows.Forms.Panel
             Me.lblCtr = New System.Windows.Forms.Label
-            Me.txtCtr = New System.Windows.Forms.ComboBox
+            Me.cboCtr = New System.Windows.Forms.ComboBox
             Me.plnCtr.SuspendLayout()
 
             '
             'plnFloat
             '
             Me.plnCtr.Controls.Add(Me.lblCtr)
-            Me.plnCtr.Controls.Add(Me.txtCtr)
+            Me.plnCtr.Controls.Add(Me.cboCtr)
             Me.plnCtr.Location = New System.Drawing.Point(0, 0)
             Me.plnCtr.Name = "plnFloat"
             Me.plnCtr.Size = New System.Drawing.Size(228, 25)
@@ -732,18 +732,18 @@ Partial Public Class fgDialog
             '
             'ComboBox1
             '
-            Me.txtCtr.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-            Me.txtCtr.Location = New System.Drawing.Point(124, 0)
-            Me.txtCtr.Name = "ComboBox1"
-            Me.txtCtr.Size = New System.Drawing.Size(100, 22)
-            Me.txtCtr.TabIndex = 1
+            Me.cboCtr.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+            Me.cboCtr.Location = New System.Drawing.Point(124, 0)
+            Me.cboCtr.Name = "ComboBox1"
+            Me.cboCtr.Size = New System.Drawing.Size(100, 22)
+            Me.cboCtr.TabIndex = 1
             Me.plnCtr.ResumeLayout(False)
 
         End Sub
 
         Friend WithEvents plnCtr As System.Windows.Forms.Panel
         Friend WithEvents lblCtr As System.Windows.Forms.Label
-        Friend WithEvents txtCtr As System.Windows.Forms.ComboBox
+        Friend WithEvents cboCtr As System.Windows.Forms.ComboBox
 
     End Class
 #End Region
