@@ -59,13 +59,12 @@ Partial Public Class fgDialog
     Private btnStyle As Int32 = -1
 
     ''' <summary>
-    ''' These values follow the MsgBoxStyle numbering (OKOnly 0, OKCancel 1, YesNoCancel 3, YesNo 4)
-    ''' and are what ButtonStyle expects.
+    ''' These values follow the MsgBoxStyle numbering and are what ButtonStyle expects.
     ''' </summary>
-    Public btnYesNo As Int32 = 4
-    Public btnYesNoCancel As Int32 = 3
-    Public btnOkOnly As Int32 = 0
-    Public btnOkCancel As Int32 = 1
+    Public btnYesNo As Int32 = MsgBoxStyle.YesNo
+    Public btnYesNoCancel As Int32 = MsgBoxStyle.YesNoCancel
+    Public btnOkOnly As Int32 = MsgBoxStyle.OkOnly
+    Public btnOkCancel As Int32 = MsgBoxStyle.OkCancel
 #End Region
 
 #Region "DateTimeFormat"
@@ -2026,9 +2025,8 @@ Partial Public Class fgDialog
             End Get
             Set(ByVal i As Integer)
                 Ctrl.Dock = i
-                ' 5 is DockStyle.Fill. Any other dock value restores the bounds saved in the
-                ' constructor.
-                If i <> 5 Then
+                ' Any dock value but Fill restores the bounds saved in the constructor.
+                If i <> DockStyle.Fill Then
                     Ctrl.Height = OrigHeight
                     Ctrl.Width = OrigWidth
                     Ctrl.Top = OrigTop
