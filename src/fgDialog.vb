@@ -48,7 +48,7 @@ Partial Public Class fgDialog
     ''' Matches the 40 pixel height of pnlButtons. It is added to the form height only when a button
     ''' style is set.
     ''' </summary>
-    Private intButtonsHeight = 40
+    Private intButtonsHeight As Int32 = 40
 #End Region
 
 #Region "Dialog Buttons"
