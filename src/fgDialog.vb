@@ -1370,7 +1370,7 @@ Partial Public Class fgDialog
         End Property
         Public Property DateStr As String
             Get
-                Return CDate(dtCtr.Value.Date)
+                Return dtCtr.Value.Date
             End Get
             Set(ByVal dt As String)
                 dtCtr.Value = CDate(dt)
@@ -1398,7 +1398,7 @@ Partial Public Class fgDialog
                 If Format = DateTimePickerFormat.Time Then
                     Return dtCtr.Value.ToLongTimeString
                 Else
-                    Return CDate(dtCtr.Value.Date)
+                    Return dtCtr.Value.Date
                 End If
             End Get
             Set(ByVal dt As String)
