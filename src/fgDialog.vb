@@ -410,11 +410,6 @@ Partial Public Class fgDialog
 
     Private Class _clsFloat
 
-        ''' <summary>
-        ''' intTemp is never assigned, so the box starts as 0 formatted with "F" and intDecimals.
-        ''' With 2 decimals that is 0.00, or 0,00 depending on the culture.
-        ''' </summary>
-        Private intTemp As Int32
         Private intDecimals As Int32
 
         Public Sub New _
@@ -490,7 +485,8 @@ Partial Public Class fgDialog
             Me.txtFloat.Name = "txtFloat"
             Me.txtFloat.Size = New System.Drawing.Size(100, 21)
             Me.txtFloat.TabIndex = 1
-            Me.txtFloat.Text = intTemp.ToString("F" & intDecimals.ToString)
+            ' The box starts at 0 with intDecimals places, such as 0.00 or 0,00 by culture.
+            Me.txtFloat.Text = 0.ToString("F" & intDecimals.ToString)
 
             '
             'fgtxtFloat
