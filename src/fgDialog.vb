@@ -964,10 +964,10 @@ Partial Public Class fgDialog
         ''' <summary>
         ''' Matches items by text, ignoring case. Every item with that text is changed.
         ''' </summary>
-        Public Sub Checked(ByVal ctrName As String, ByVal Check As Boolean)
+        Public Sub Checked(ByVal strText As String, ByVal Check As Boolean)
             Dim i As Int32
             For i = 0 To intAnzahlBtn - 1
-                If Ctr(i).Text.ToLower = ctrName.ToLower Then
+                If Ctr(i).Text.ToLower = strText.ToLower Then
                     Ctr(i).Checked = Check
                     If Check Then
                         ctrText = Ctr(i).Text
@@ -979,10 +979,10 @@ Partial Public Class fgDialog
                 End If
             Next i
         End Sub
-        Public Sub Enabled(ByVal ctrName As String, ByVal Enable As Boolean)
+        Public Sub Enabled(ByVal strText As String, ByVal Enable As Boolean)
             Dim i As Int32
             For i = 0 To intAnzahlBtn - 1
-                If Ctr(i).Text.ToLower = ctrName.ToLower Then
+                If Ctr(i).Text.ToLower = strText.ToLower Then
                     Ctr(i).Enabled = Enable
                 End If
             Next i
@@ -1123,10 +1123,10 @@ Partial Public Class fgDialog
         ''' <summary>
         ''' Returns False when no item has the given text.
         ''' </summary>
-        Public Function IsChecked(ByVal ctrName As String) As Boolean
+        Public Function IsChecked(ByVal strText As String) As Boolean
             Dim i As Int32
             For i = 0 To intAnzahlBtn - 1
-                If Ctr(i).Text.ToLower = ctrName.ToLower Then
+                If Ctr(i).Text.ToLower = strText.ToLower Then
                     Return Ctr(i).Checked
                 End If
             Next i
@@ -1136,20 +1136,20 @@ Partial Public Class fgDialog
                 Return ctrName
             End Get
         End Property
-        Public Sub Checked(ByVal ctrName As String, ByVal Check As Boolean)
+        Public Sub Checked(ByVal strText As String, ByVal Check As Boolean)
             Dim i As Int32
             For i = 0 To intAnzahlBtn - 1
-                If Ctr(i).Text.ToLower = ctrName.ToLower Then
+                If Ctr(i).Text.ToLower = strText.ToLower Then
                     Ctr(i).Checked = Check
                     ctrText = Ctr(i).Text
                     Me.ctrName = Ctr(i).Name
                 End If
             Next i
         End Sub
-        Public Sub Enabled(ByVal ctrName As String, ByVal Enable As Boolean)
+        Public Sub Enabled(ByVal strText As String, ByVal Enable As Boolean)
             Dim i As Int32
             For i = 0 To intAnzahlBtn - 1
-                If Ctr(i).Text.ToLower = ctrName.ToLower Then
+                If Ctr(i).Text.ToLower = strText.ToLower Then
                     Ctr(i).Enabled = Enable
                 End If
             Next i
